@@ -143,7 +143,7 @@ Public Class RptDI0727_Out
     ''' Runs once before the first FetchData. Every field that FetchData or the layout binds to must
     ''' be added here, or assigning Fields("…").Value later fails.
     ''' </summary>
-    Private Sub RptMt0403_Out_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DataInitialize
+    Private Sub RptDI0727_Out_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DataInitialize
 
         '明細部の行ごとの色変わり
         Me.Detail.BackColor = System.Drawing.Color.Empty
@@ -204,7 +204,7 @@ Public Class RptDI0727_Out
 
     'データバインドを開始した時に発生
 
-    Private Sub RptMt0403_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
+    Private Sub RptDI0727_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
 
         Dim drwRow As DataRow
         Dim drwTenpo As DataRow
