@@ -8,7 +8,8 @@ Public Class RptDI0727_Out
 
     '添え字用
     Private mintI As Integer = 0
-    Private i As Integer = 1
+    '印字した明細数
+    Private mintDetailCount As Integer = 1
     '行数
     Private mintGyo As Integer
     'データ数
@@ -183,7 +184,7 @@ Public Class RptDI0727_Out
         Fields.Add("TENPO")                             '店舗
 
         ' The counters are reset for each run of the report.
-        i = 0
+        mintDetailCount = 0
         mintPage = 0
         mintGyo = 0
         mbln1LinePrint = True
@@ -284,7 +285,7 @@ Public Class RptDI0727_Out
 		' controls' formatted text, so it relies on this section's Format having bound the current
 		' row.
 		Me.Detail.AddBookmark("(店舗：" & lblTENPOCD.Text & ")" & lblTENPONM.Text & "\(棚番号：" & txtTANA.Text & ")\(商品：" & txtJAN.Text & ")" & txtNM.Text)
-		i += 1
+		mintDetailCount += 1
     End Sub
 
     Private Sub subヘッダー項目設定処理()
