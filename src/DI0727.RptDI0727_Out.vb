@@ -289,16 +289,14 @@ Public Class RptDI0727_Out
     End Sub
 
     Private Sub subヘッダー項目設定処理()
-        Dim intCount As Integer = 1
-
         ' Only entry 1 of the header item data is used for the group header captions.
-        txtH01.Text = gudt帳票ヘッダー項目Data(intCount).mstrHeaderNm1
-        txtH02.Text = gudt帳票ヘッダー項目Data(intCount).mstrHeaderNm2
-        txtH03.Text = gudt帳票ヘッダー項目Data(intCount).mstrHeaderNm3
-        txtH04.Text = gudt帳票ヘッダー項目Data(intCount).mstrHeaderNm4
-        txtH05.Text = gudt帳票ヘッダー項目Data(intCount).mstrHeaderNm5
-        txtH06.Text = gudt帳票ヘッダー項目Data(intCount).mstrHeaderNm6
-        txtH07.Text = gudt帳票ヘッダー項目Data(intCount).mstrHeaderNm7
+        txtH01.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm1
+        txtH02.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm2
+        txtH03.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm3
+        txtH04.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm4
+        txtH05.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm5
+        txtH06.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm6
+        txtH07.Text = gudt帳票ヘッダー項目Data(1).mstrHeaderNm7
 
     End Sub
 
